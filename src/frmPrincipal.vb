@@ -259,19 +259,19 @@ Public Class frmPrincipal
             For posChave As Integer = 0 To chaves.Length - 1
                 houveFalha = False
                 chave = chaves(posChave)
-                ' Maps the request code to the event type: 0→210200, 1→210210, 2→210220, 3→210240.
-                ' Any other code leaves manifestar at 0, so the check below rejects every key.
-                Select Case CInt(solicitacao.manifestacao)
-                    Case 0
+                ' Maps each request member to its own event code (Item210200→210200 and so on).
+                ' Item0 matches no case and leaves manifestar at 0, so the check below rejects every key.
+                Select Case solicitacao.manifestacao
+                    Case WsServicoRemoto.ManifestacaoDestinatarioNFe.Item210200
                         manifestar = 210200
                         Exit Select
-                    Case 1
+                    Case WsServicoRemoto.ManifestacaoDestinatarioNFe.Item210210
                         manifestar = 210210
                         Exit Select
-                    Case 2
+                    Case WsServicoRemoto.ManifestacaoDestinatarioNFe.Item210220
                         manifestar = 210220
                         Exit Select
-                    Case 3
+                    Case WsServicoRemoto.ManifestacaoDestinatarioNFe.Item210240
                         manifestar = 210240
                         Exit Select
                 End Select
@@ -309,9 +309,9 @@ Public Class frmPrincipal
                     End If
                 End If
                 txtAndamento.Text &= vbCrLf & retornoManifestar
-                ' Keys before the last report EmAndamento. The last key reports Concluida or Falha
+                ' Keys before the last report Andamento. The last key reports Concluido or Falha
                 ' from its own houveFalha only, because the flag is reset for every key.
-                _servicoRemoto.Atualizar(solicitacao.idSolicitacao, cpfCnpj, retornoManifestar, CInt(If(posChave = chaves.Count - 1, If(Not houveFalha, WsServicoRemoto.StatusServicoRemoto.Concluida, WsServicoRemoto.StatusServicoRemoto.Falha), WsServicoRemoto.StatusServicoRemoto.EmAndamento)), _token)
+                _servicoRemoto.Atualizar(solicitacao.idSolicitacao, cpfCnpj, retornoManifestar, CInt(If(posChave = chaves.Count - 1, If(Not houveFalha, WsServicoRemoto.StatusServicoRemoto.Concluido, WsServicoRemoto.StatusServicoRemoto.Falha), WsServicoRemoto.StatusServicoRemoto.Andamento)), _token)
             Next
         Catch ex As Exception
             _log.GravarLogErro("fmrPrincipal.RealizarManifestacao", ex)

@@ -1,17 +1,5 @@
 Namespace Enumeradores
 
-    ''' <summary>
-    ''' The values are the codes themselves, so CInt(Ciencia) is 210210. Because values are
-    ''' explicit, member order has no effect.
-    ''' </summary>
-    Public Enum ManifestacaoDestinatarioNFe
-        Sem_Manifestacao = 0
-        Confirmada_Operacao = 210200
-        Desconhecida = 210220
-        Operacao_Nao_Realizada = 210240
-        Ciencia = 210210
-    End Enum
-
     Public Enum StatusServicoRemoto
         INDISPONIVEL = 1
         SOLICITACAO = 2

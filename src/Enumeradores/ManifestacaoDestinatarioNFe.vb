@@ -7,6 +7,11 @@ Namespace Enumeradores
     Public Enum ManifestacaoDestinatarioNFe
 
         ''' <summary>
+        ''' Nenhuma manifestação registrada.
+        ''' </summary>
+        Sem_Manifestacao = 0
+
+        ''' <summary>
         ''' Confirma que esta Nota é de sua empresa.
         ''' </summary>
         Confirmada_Operacao = 210200
