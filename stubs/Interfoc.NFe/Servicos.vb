@@ -1,9 +1,5 @@
 ' Substituta da biblioteca NF-e do fornecedor: gera os pedidos em XML, assina o evento e os envia aos
 ' serviços nacionais da NF-e, cujo endereço vem das configurações do programa (NFe.AN.Producao).
-Imports System.Configuration
-Imports System.Net
-Imports System.Security.Cryptography.X509Certificates
-Imports System.Security.Cryptography.Xml
 
 Namespace Servicos
 

@@ -1,0 +1,123 @@
+''' <summary>
+''' Início, Meus dados, certificado, iniciar/parar e proxy (jobs 1-4 e 7), pelos formulários do programa.
+''' </summary>
+<TestFixture>
+Public Class TestesFormularios
+
+    <TearDown>
+    Public Sub Fechar()
+        Ambiente.FecharFormularios()
+    End Sub
+
+    <Test>
+    Public Sub PrimeiraExecucaoPedeMeusDados()
+        Using dialogos As New Dialogos
+            Ambiente.Principal.Show()
+            Assert.That(dialogos.Titulos, [Is].EqualTo({"Mensagem", "Meus dados"}))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub ConfiguracaoValidaCarregaEPedeCertificado()
+        Ambiente.GravarConfig(Ambiente.CNPJ, 35)
+        Using dialogos As New Dialogos
+            Ambiente.Principal.Show()
+            Assert.That(Ambiente.Principal.GetCnpj, [Is].EqualTo(Ambiente.CNPJ))
+            Assert.That(dialogos.Titulos, [Is].EqualTo({"Certificado(s) Digital(is) disponível(is)", "Sem certificado"}))
+        End Using
+    End Sub
+
+    <TestCase("1122233300018", 35)>
+    <TestCase(Ambiente.CNPJ, 0)>
+    Public Sub ConfiguracaoInvalidaAvisaSemDados(ByVal cnpj As String, ByVal uf As Integer)
+        Ambiente.GravarConfig(cnpj, uf)
+        Using dialogos As New Dialogos
+            Ambiente.Principal.Show()
+            Assert.That(dialogos.Titulos, [Is].EqualTo({"Sem dados"}))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub MeusDadosGravaConfigMantendoProxyERecarrega()
+        Ambiente.GravarConfig("123", 35, "<proxy><endereco>http://proxy.exemplo:3128</endereco><usuario>u</usuario><senha>s</senha></proxy>")
+        Using dialogos As New Dialogos(AddressOf PreencherMeusDados)
+            Ambiente.Principal.Show()
+            Ambiente.Principal.tsbMeusDados.PerformClick()
+            Assert.That(dialogos.Titulos, [Is].EqualTo({"Sem dados", "Meus dados", "Certificado(s) Digital(is) disponível(is)", "Sem certificado"}))
+        End Using
+        Dim config As XElement = XElement.Load("config.xml")
+        Assert.That(config.<dados>.<cnpj>.Value, [Is].EqualTo(Ambiente.CNPJ))
+        Assert.That(config.<dados>.<uf>.Value, [Is].EqualTo("43"))
+        Assert.That(config.<proxy>.<endereco>.Value, [Is].EqualTo("http://proxy.exemplo:3128"))
+        Assert.That(Ambiente.Principal.GetCnpj, [Is].EqualTo(Ambiente.CNPJ))
+    End Sub
+
+    Private Function PreencherMeusDados(ByVal dialogo As Form) As Boolean
+        Dim dados As frmDados = TryCast(dialogo, frmDados)
+        If dados Is Nothing Then Return False
+        dados.txtCpfCnpj.Text = Ambiente.CNPJ
+        dados.cboUF.SelectedValue = CInt(Enumeradores.SiglaUf.RS)
+        dados.btnSalvar.PerformClick()
+        Return True
+    End Function
+
+    <Test>
+    Public Sub CertificadoSoHabilitaIniciarDentroDaValidade()
+        Ambiente.GravarConfig(Ambiente.CNPJ, 35)
+        Using dialogos As New Dialogos(Dialogos.Escolher(Ambiente.CERT_VENCIDO))
+            Ambiente.Principal.Show()
+            Assert.That(Ambiente.Principal.tsbIniciarPararServico.Enabled, [Is].False)
+            Assert.That(dialogos.Titulos.Last, [Is].EqualTo("Certificado inválido"))
+        End Using
+        Using dialogos As New Dialogos(Dialogos.Escolher(Ambiente.CERT_VALIDO))
+            Ambiente.Principal.tsbSelecionarCertificado.PerformClick()
+            Assert.That(Ambiente.Principal.tsbIniciarPararServico.Enabled, [Is].True)
+            Assert.That(dialogos.Titulos, [Is].EqualTo({"Certificado(s) Digital(is) disponível(is)"}))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub IniciaEParaOServico()
+        Dim log As String = Path.Combine(Ambiente.CNPJ, "log", "eventos", Now.ToString("yyyy-MM-dd") & ".txt")
+        File.Delete(log)
+        Ambiente.GravarConfig(Ambiente.CNPJ, 35)
+        Ambiente.IniciarSubstitutas()
+        Try
+            Using dialogos As New Dialogos(Dialogos.Escolher(Ambiente.CERT_VALIDO))
+                Ambiente.Principal.Show()
+                Ambiente.Principal.tsbIniciarPararServico.PerformClick()
+                Assert.That(Ambiente.Principal.tsbIniciarPararServico.Text, [Is].EqualTo("Iniciado"))
+                Ambiente.Principal.tsbIniciarPararServico.PerformClick()
+                Assert.That(Ambiente.Principal.tsbIniciarPararServico.Text, [Is].EqualTo("Parado"))
+            End Using
+        Finally
+            Ambiente.PararSubstitutas()
+        End Try
+        Assert.That(File.ReadAllText(log), Does.Contain("Serviço de monitoramento iniciado com sucesso!").And.Contain("Serviço de monitoramento parado com sucesso!"))
+    End Sub
+
+    <Test>
+    Public Sub ProxyGravadoELidoNaCarga()
+        Ambiente.GravarConfig(Ambiente.CNPJ, 35)
+        Using dialogos As New Dialogos(AddressOf PreencherProxy)
+            Global.IntegradorA3.My.MyProject.Forms.frmConfiguraProxy.ShowDialog()
+        End Using
+        Assert.That(XElement.Load("config.xml").<dados>.<cnpj>.Value, [Is].EqualTo(Ambiente.CNPJ))
+        Using dialogos As New Dialogos
+            Ambiente.Principal.Show()
+        End Using
+        Assert.That(Globals.proxy.Address, [Is].EqualTo(New Uri("http://proxy.exemplo:3128/")))
+        Dim credencial As Net.NetworkCredential = Globals.proxy.Credentials.GetCredential(Nothing, Nothing)
+        Assert.That({credencial.UserName, credencial.Password}, [Is].EqualTo({"usuario", "senha"}))
+    End Sub
+
+    Private Function PreencherProxy(ByVal dialogo As Form) As Boolean
+        Dim configuracao As frmConfiguraProxy = TryCast(dialogo, frmConfiguraProxy)
+        If configuracao Is Nothing Then Return False
+        configuracao.txtEndereco.Text = "http://proxy.exemplo:3128"
+        configuracao.txtUsuario.Text = "usuario"
+        configuracao.txtSenha.Text = "senha"
+        configuracao.btnSalvar.PerformClick()
+        Return True
+    End Function
+End Class
