@@ -22,7 +22,10 @@ Namespace Servicos
             _proxy = proxy
         End Sub
 
-        Protected Shared Sub Gravar(ByVal documento As Object, ByVal arquivo As String)
+        ''' <summary>
+        ''' O documento em XML, sem espaços entre os elementos (o que se assina não pode mudar ao gravar).
+        ''' </summary>
+        Protected Shared Function Serializar(ByVal documento As Object) As XmlDocument
             Dim doc As New XmlDocument With {.PreserveWhitespace = True}
             Dim semPrefixos As New XmlSerializerNamespaces
             semPrefixos.Add("", Core.NS)
@@ -30,8 +33,8 @@ Namespace Servicos
                 Dim serializador As New XmlSerializer(documento.GetType)
                 serializador.Serialize(escritor, documento, semPrefixos)
             End Using
-            doc.Save(arquivo)
-        End Sub
+            Return doc
+        End Function
 
         Protected Shared Function Ler(Of T)(ByVal no As XmlNode) As T
             Return CType(New XmlSerializer(GetType(T)).Deserialize(New XmlNodeReader(no)), T)
@@ -74,7 +77,7 @@ Namespace Servicos
         End Sub
 
         Public Sub GerarConsultaDistribuicaoDFe(ByVal consulta As DistirbuicaoDFe.distDFeInt, ByVal arquivo As String)
-            Gravar(consulta, arquivo)
+            Serializar(consulta).Save(arquivo)
         End Sub
 
         ''' <summary>
@@ -97,9 +100,7 @@ Namespace Servicos
         ''' RSA-SHA1, com o X509Data do certificado). Sem chave privada a assinatura falha aqui.
         ''' </summary>
         Public Sub GerarManifestacaoEAssinar(ByVal idLote As Integer, ByVal evento As ManifestacaoDestinatario.TEvento, ByVal arquivo As String)
-            Gravar(evento, arquivo)
-            Dim doc As New XmlDocument With {.PreserveWhitespace = True}
-            doc.Load(arquivo)
+            Dim doc As XmlDocument = Serializar(evento)
             Dim assinatura As New SignedXml(doc) With {.SigningKey = _certificado.PrivateKey}
             assinatura.SignedInfo.SignatureMethod = SignedXml.XmlDsigRSASHA1Url
             Dim referencia As New Reference("#" & evento.infEvento.Id) With {.DigestMethod = SignedXml.XmlDsigSHA1Url}
@@ -135,7 +136,7 @@ Namespace Servicos
         ''' O pedido de download não tem lote: idLote só segue a assinatura dos outros serviços.
         ''' </summary>
         Public Sub GerarXmlDownload(ByVal idLote As Integer, ByVal pedido As DownloadNotaEletronica.TDownloadNFe, ByVal arquivo As String)
-            Gravar(pedido, arquivo)
+            Serializar(pedido).Save(arquivo)
         End Sub
 
         Public Function DownloadNotas(ByVal uf As Core.SiglaUf, ByVal ambiente As Core.TipoAmbienteDonwload, ByVal arqEnvio As String, ByVal arqRetorno As String) As DownloadNotaEletronica.TRetDownloadNFe
