@@ -1,5 +1,8 @@
 Public Class Log
 
+    ' Uma gravação por vez: o formulário e o serviço de monitoramento gravam nos mesmos arquivos.
+    Private Shared ReadOnly _trava As New Object
+
     'Grava log de eventos
     Public Sub GravarLogEvento(ByVal msg As String)
         ' Resolved against the working directory, not necessarily the executable's folder.
@@ -16,10 +19,12 @@ Public Class Log
         End If
 
 
-        Dim myfile = New System.IO.StreamWriter(System.IO.Path.Combine(dir, arq), True)
-        ' The extra vbCrLf leaves a blank line after each entry.
-        myfile.WriteLine(Now.ToLongTimeString & " -> " & msg & vbCrLf)
-        myfile.Close()
+        SyncLock _trava
+            Dim myfile = New System.IO.StreamWriter(System.IO.Path.Combine(dir, arq), True)
+            ' The extra vbCrLf leaves a blank line after each entry.
+            myfile.WriteLine(Now.ToLongTimeString & " -> " & msg & vbCrLf)
+            myfile.Close()
+        End SyncLock
     End Sub
 
 
@@ -35,10 +40,12 @@ Public Class Log
             System.IO.Directory.CreateDirectory(dir)
         End If
 
-        Dim myfile = New System.IO.StreamWriter(System.IO.Path.Combine(dir, arq), True)
-        ' ex must not be Nothing. Its ToString includes the stack trace.
-        myfile.WriteLine(Now.ToLongTimeString & " : " & msg & vbCrLf & ex.ToString & vbCrLf)
-        myfile.Close()
+        SyncLock _trava
+            Dim myfile = New System.IO.StreamWriter(System.IO.Path.Combine(dir, arq), True)
+            ' ex must not be Nothing. Its ToString includes the stack trace.
+            myfile.WriteLine(Now.ToLongTimeString & " : " & msg & vbCrLf & ex.ToString & vbCrLf)
+            myfile.Close()
+        End SyncLock
     End Sub
 
 End Class

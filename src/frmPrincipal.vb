@@ -46,6 +46,10 @@ Public Class frmPrincipal
     End Sub
 
     Private Sub frm_principal_FormClosing(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.FormClosing
+        ' Closing ends the worker, as a stop does. Mono's Application.Exit raises FormClosing again, so this
+        ' handler is removed first.
+        RemoveHandler FormClosing, AddressOf frm_principal_FormClosing
+        If _thWs IsNot Nothing Then _thWs.Abort()
         Application.Exit()
     End Sub
 
@@ -106,10 +110,10 @@ Public Class frmPrincipal
                     _thWs = New Thread(AddressOf verificarWs)
                     _thWs.Start()
                     _log.GravarLogEvento("Serviço de monitoramento iniciado com sucesso!")
-                    MessageBox.Show("Serviço de monitoramento iniciado com sucesso!")
                     tsbIniciarPararServico.Image = My.Resources._stop
                     tsbIniciarPararServico.ToolTipText = "Parar serviço de monitoramento"
                     tsbIniciarPararServico.Text = "Iniciado"
+                    MessageBox.Show("Serviço de monitoramento iniciado com sucesso!")
                 Else
                     MessageBox.Show("É necessário informar um certificado para usar o serviço remoto!")
                 End If
@@ -142,9 +146,9 @@ Public Class frmPrincipal
                 txtAndamento.Text = "Verificando se há alguma ação pendente..."
                 _log.GravarLogEvento("Iniciando verificação do serviço remoto")
                 System.Net.ServicePointManager.Expect100Continue = False
-                Dim pedido As WsServicoRemoto.SolicitacaoServicoRemoto = _servicoRemoto.Verificar(cpfCnpj, _token)
                 _armazenamento.Proxy = proxy
                 _servicoRemoto.Proxy = proxy
+                Dim pedido As WsServicoRemoto.SolicitacaoServicoRemoto = _servicoRemoto.Verificar(cpfCnpj, _token)
                 If pedido.tipoPedido = WsServicoRemoto.TipoServicoRemoto.ManifestacaoDestinatario Then
                     semAcoesPendentes = 0
                     _log.GravarLogEvento("Solicitação encontrada: Manifestação do Destinatário")
@@ -168,7 +172,7 @@ Public Class frmPrincipal
                 falhas += 1
                 ' falhas is never reset, so the stop path runs on the tenth failure over the
                 ' thread's life, not the tenth in a row.
-                If falhas = 10 Then IniciarPararServico()
+                If falhas = 10 Then BeginInvoke(New MethodInvoker(AddressOf IniciarPararServico))
             End Try
         End While
     End Sub

@@ -68,9 +68,18 @@ Public Class Ambiente
     End Property
 
     ''' <summary>
+    ''' O serviço de monitoramento (verificarWs) que o frmPrincipal iniciou por último.
+    ''' </summary>
+    Public Shared Function Trabalho() As Threading.Thread
+        Return GetType(frmPrincipal).GetField("_thWs", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Principal)
+    End Function
+
+    ''' <summary>
     ''' Descarta os formulários do programa, para que o próximo teste os abra do começo.
     ''' </summary>
     Public Shared Sub FecharFormularios()
+        ' Um serviço de monitoramento que um teste falho deixou rodando pararia o processo de testes.
+        If Trabalho() IsNot Nothing Then Trabalho.Abort()
         With Global.IntegradorA3.My.MyProject.Forms
             .frmPrincipal = Nothing
             .frmDados = Nothing
@@ -101,13 +110,17 @@ Public Class Dialogos
 
     Private Sub Responder(ByVal sender As Object, ByVal e As EventArgs) Handles _relogio.Tick
         _abertos.RemoveWhere(Function(f) Not f.Visible)
-        For Each dialogo As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible).ToList
-            If _abertos.Add(dialogo) Then
-                Titulos.Add(dialogo.Text)
-                ' Fora deste Tick, para que o relógio atenda também os diálogos que a ação abrir.
-                dialogo.BeginInvoke(New Action(Sub() If _acao Is Nothing OrElse Not _acao(dialogo) Then dialogo.Close()))
-            End If
-        Next
+        ' Só o de cima: no Mono, o Close de um diálogo que tem outro por cima não o fecha; ele é fechado de novo
+        ' quando volta a ser o de cima.
+        Dim dialogo As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        If dialogo Is Nothing Then Return
+        If _abertos.Add(dialogo) Then
+            Titulos.Add(dialogo.Text)
+            ' Fora deste Tick, para que o relógio atenda também os diálogos que a ação abrir.
+            dialogo.BeginInvoke(New Action(Sub() If _acao Is Nothing OrElse Not _acao(dialogo) Then dialogo.Close()))
+        Else
+            dialogo.BeginInvoke(New Action(AddressOf dialogo.Close))
+        End If
     End Sub
 
     ''' <summary>
@@ -137,5 +150,56 @@ Public Class Dialogos
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _relogio.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' Um proxy HTTP pequeno nesta máquina: responde 407 a quem não se autentica (Basic), anota cada pedido
+''' autenticado como "usuario:senha endereço" e o repassa ao mesmo endereço em localhost.
+''' </summary>
+Public Class ProxyDeTeste
+    Public ReadOnly Pedidos As New Concurrent.ConcurrentQueue(Of String)
+    Private ReadOnly _ouvinte As New Net.HttpListener
+
+    Public Sub New(ByVal porta As Integer)
+        _ouvinte.Prefixes.Add("http://*:" & porta & "/")
+        _ouvinte.Start()
+        Dim atendimento As New Threading.Thread(AddressOf Atender) With {.IsBackground = True}
+        atendimento.Start()
+    End Sub
+
+    Public Sub Parar()
+        _ouvinte.Close()
+    End Sub
+
+    Private Sub Atender()
+        Try
+            While True
+                Dim contexto As Net.HttpListenerContext = _ouvinte.GetContext
+                Dim credencial As String = contexto.Request.Headers("Proxy-Authorization")
+                If credencial Is Nothing Then
+                    contexto.Response.StatusCode = 407
+                    contexto.Response.AddHeader("Proxy-Authenticate", "Basic realm=""proxy""")
+                    contexto.Response.Close()
+                    Continue While
+                End If
+                ' RawUrl traz o endereço pedido ao proxy; Url, no Mono, traz a porta do proxy.
+                Pedidos.Enqueue(Text.Encoding.UTF8.GetString(Convert.FromBase64String(credencial.Substring("Basic ".Length))) & " " & contexto.Request.RawUrl)
+                Dim repasse As Net.HttpWebRequest = Net.WebRequest.Create(New UriBuilder(contexto.Request.RawUrl) With {.Host = "localhost"}.Uri)
+                repasse.Method = contexto.Request.HttpMethod
+                repasse.ContentType = contexto.Request.ContentType
+                repasse.Headers("SOAPAction") = contexto.Request.Headers("SOAPAction")
+                Using corpo As Stream = repasse.GetRequestStream
+                    contexto.Request.InputStream.CopyTo(corpo)
+                End Using
+                Using resposta As Net.HttpWebResponse = repasse.GetResponse
+                    contexto.Response.ContentType = resposta.ContentType
+                    resposta.GetResponseStream.CopyTo(contexto.Response.OutputStream)
+                End Using
+                contexto.Response.Close()
+            End While
+        Catch ex As Exception
+            ' Parado, ou um repasse falhou: o teste o percebe pelos pedidos que não chegam.
+        End Try
     End Sub
 End Class

@@ -97,6 +97,73 @@ Public Class TestesFormularios
     End Sub
 
     <Test>
+    Public Sub FecharComOServicoIniciadoEncerraOTrabalho()
+        Ambiente.GravarConfig(Ambiente.CNPJ, 35)
+        Ambiente.IniciarSubstitutas()
+        Try
+            Using dialogos As New Dialogos(Dialogos.Escolher(Ambiente.CERT_VALIDO))
+                Ambiente.Principal.Show()
+                Ambiente.Principal.tsbIniciarPararServico.PerformClick()
+                Dim trabalho As Threading.Thread = Ambiente.Trabalho
+                Ambiente.Principal.Close()
+                Assert.That(trabalho.Join(10000), "O serviço de monitoramento seguiu depois da janela")
+                ' Consome o WM_QUIT de Application.Exit, que fecharia o próximo diálogo deste processo.
+                Application.DoEvents()
+            End Using
+        Finally
+            Ambiente.PararSubstitutas()
+        End Try
+    End Sub
+
+    <Test>
+    Public Sub ServicoRemotoForaDoArParaODepoisDeDezFalhas()
+        Dim log As String = Path.Combine(Ambiente.CNPJ, "log", "eventos", Now.ToString("yyyy-MM-dd") & ".txt")
+        File.Delete(log)
+        Ambiente.GravarConfig(Ambiente.CNPJ, 35)
+        Using dialogos As New Dialogos(Dialogos.Escolher(Ambiente.CERT_VALIDO))
+            Ambiente.Principal.Show()
+            Ambiente.Principal.tsbIniciarPararServico.PerformClick()
+            Dialogos.Aguardar(Function() Ambiente.Principal.tsbIniciarPararServico.Text = "Parado" AndAlso Not Ambiente.Trabalho.IsAlive)
+        End Using
+        Assert.That(Text.RegularExpressions.Regex.Matches(File.ReadAllText(log), "Serviço de monitoramento (iniciado|parado)").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Value), [Is].EqualTo({"Serviço de monitoramento iniciado", "Serviço de monitoramento parado"}))
+    End Sub
+
+    <Test>
+    Public Sub LogRecebeGravacoesSimultaneas()
+        Globals.cpfCnpj = Ambiente.CNPJ
+        Dim marca As String = Guid.NewGuid.ToString("N")
+        Dim log As New Log
+        Threading.Tasks.Parallel.For(0, 400, Sub(i) If i Mod 2 = 0 Then log.GravarLogEvento(marca) Else log.GravarLogErro(marca, New Exception))
+        Dim entradas As Integer = Directory.GetFiles(Path.Combine(Ambiente.CNPJ, "log"), "*.txt", SearchOption.AllDirectories).Sum(Function(arquivo) Text.RegularExpressions.Regex.Matches(File.ReadAllText(arquivo), marca).Count)
+        Assert.That(entradas, [Is].EqualTo(400))
+    End Sub
+
+    <Test>
+    Public Sub VerificacaoUsaOProxyDoConfig()
+        Const URL_SERVICO As String = "IntegradorA3_WsServicoRemoto_ServicoRemoto"
+        Dim original As String = Global.IntegradorA3.My.MySettings.Default(URL_SERVICO)
+        ' Um nome que só o proxy resolve: para localhost o Mono não usa proxy.
+        Global.IntegradorA3.My.MySettings.Default(URL_SERVICO) = original.Replace("localhost", "servico-remoto.exemplo")
+        Dim proxy As New ProxyDeTeste(8703)
+        Ambiente.GravarConfig(Ambiente.CNPJ, 35, "<proxy><endereco>http://localhost:8703</endereco><usuario>usuario</usuario><senha>senha</senha></proxy>")
+        Ambiente.IniciarSubstitutas()
+        Try
+            Dim solicitacao As Global.ServicoRemoto.Solicitacao = Ambiente.Remoto.Incluir(Ambiente.CNPJ, "NFeConsultaDistribuicaoDFe", "0", "0", "")
+            Using dialogos As New Dialogos(Dialogos.Escolher(Ambiente.CERT_VALIDO))
+                Ambiente.Principal.Show()
+                Ambiente.Principal.tsbIniciarPararServico.PerformClick()
+                Dialogos.Aguardar(Function() solicitacao.status = "Concluido")
+                Ambiente.Principal.tsbIniciarPararServico.PerformClick()
+            End Using
+            Assert.That(proxy.Pedidos, Has.Some.EqualTo("usuario:senha http://servico-remoto.exemplo:8701/ServicoRemoto.asmx"))
+        Finally
+            Global.IntegradorA3.My.MySettings.Default(URL_SERVICO) = original
+            proxy.Parar()
+            Ambiente.PararSubstitutas()
+        End Try
+    End Sub
+
+    <Test>
     Public Sub ProxyGravadoELidoNaCarga()
         Ambiente.GravarConfig(Ambiente.CNPJ, 35)
         Using dialogos As New Dialogos(AddressOf PreencherProxy)
