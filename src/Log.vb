@@ -20,10 +20,15 @@ Public Class Log
 
 
         SyncLock _trava
-            Dim myfile = New System.IO.StreamWriter(System.IO.Path.Combine(dir, arq), True)
-            ' The extra vbCrLf leaves a blank line after each entry.
-            myfile.WriteLine(Now.ToLongTimeString & " -> " & msg & vbCrLf)
-            myfile.Close()
+            ' Inside a Finally, the Abort that stops the service waits for the entry to be closed. Cut
+            ' inside New StreamWriter, it would leave the file open and every later entry would fail.
+            Try
+            Finally
+                Dim myfile = New System.IO.StreamWriter(System.IO.Path.Combine(dir, arq), True)
+                ' The extra vbCrLf leaves a blank line after each entry.
+                myfile.WriteLine(Now.ToLongTimeString & " -> " & msg & vbCrLf)
+                myfile.Close()
+            End Try
         End SyncLock
     End Sub
 
@@ -41,10 +46,14 @@ Public Class Log
         End If
 
         SyncLock _trava
-            Dim myfile = New System.IO.StreamWriter(System.IO.Path.Combine(dir, arq), True)
-            ' ex must not be Nothing. Its ToString includes the stack trace.
-            myfile.WriteLine(Now.ToLongTimeString & " : " & msg & vbCrLf & ex.ToString & vbCrLf)
-            myfile.Close()
+            ' In a Finally for the same reason as in GravarLogEvento.
+            Try
+            Finally
+                Dim myfile = New System.IO.StreamWriter(System.IO.Path.Combine(dir, arq), True)
+                ' ex must not be Nothing. Its ToString includes the stack trace.
+                myfile.WriteLine(Now.ToLongTimeString & " : " & msg & vbCrLf & ex.ToString & vbCrLf)
+                myfile.Close()
+            End Try
         End SyncLock
     End Sub
 

@@ -23,8 +23,7 @@ Public Class frmPrincipal
     Private _log As New Log
 
     Private Sub frm_principal_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        ' verificarWs and everything it calls write to txtAndamento from the worker thread. This
-        ' turns off the check that would otherwise throw on those calls.
+        ' The worker thread changes txtAndamento only through MostrarAndamento, on the form's thread.
         CheckForIllegalCrossThreadCalls = False
         CarregarConfiguracoes()
     End Sub
@@ -135,15 +134,23 @@ Public Class frmPrincipal
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Replaces txtAndamento's text, or appends to it, on the form's thread: Mono's X11 driver crashes when
+    ''' the worker thread changes the text box itself.
+    ''' </summary>
+    Private Sub MostrarAndamento(ByVal texto As String, Optional ByVal acrescentar As Boolean = False)
+        Invoke(New MethodInvoker(Sub() txtAndamento.Text = If(acrescentar, txtAndamento.Text & texto, texto)))
+    End Sub
+
     Private Sub verificarWs()
         ' semAcoesPendentes counts consecutive empty polls. Only the first one in a run writes the
         ' idle notice, and any found request resets it.
         Dim falhas As Integer = 0, semAcoesPendentes As Integer = 0
-        txtAndamento.Text = "Iniciando verificação do serviço remoto"
+        MostrarAndamento("Iniciando verificação do serviço remoto")
         _log.GravarLogEvento("Iniciando verificação do serviço remoto")
         While True
             Try
-                txtAndamento.Text = "Verificando se há alguma ação pendente..."
+                MostrarAndamento("Verificando se há alguma ação pendente...")
                 _log.GravarLogEvento("Iniciando verificação do serviço remoto")
                 System.Net.ServicePointManager.Expect100Continue = False
                 _armazenamento.Proxy = proxy
@@ -152,17 +159,17 @@ Public Class frmPrincipal
                 If pedido.tipoPedido = WsServicoRemoto.TipoServicoRemoto.ManifestacaoDestinatario Then
                     semAcoesPendentes = 0
                     _log.GravarLogEvento("Solicitação encontrada: Manifestação do Destinatário")
-                    txtAndamento.Text = "Solicitação encontrada: Manifestação do Destinatário"
+                    MostrarAndamento("Solicitação encontrada: Manifestação do Destinatário")
                     RealizarManifestacao(pedido)
                 ElseIf pedido.tipoPedido = WsServicoRemoto.TipoServicoRemoto.NFeConsultaDistribuicaoDFe Then
                     semAcoesPendentes = 0
                     _log.GravarLogEvento("Solicitação encontrada: Consulta distribuição DFe")
-                    txtAndamento.Text = "Solicitação encontrada: Consulta distribuição DFe"
+                    MostrarAndamento("Solicitação encontrada: Consulta distribuição DFe")
                     ExecutarConsultaDistribuicao(pedido)
                 Else
                     semAcoesPendentes += 1
                     If semAcoesPendentes = 1 Then _log.GravarLogEvento("Nenhuma solicitação encontrada: o serviço irá 'dormir' por 3 segundos" & vbCrLf & "NÃO SERÁ GRAVADO LOG ATÉ A PRÓXIMA SOLICITAÇÃO ENCONTRADA!")
-                    txtAndamento.Text &= " Nenhuma solicitação encontrada"
+                    MostrarAndamento(" Nenhuma solicitação encontrada", True)
                 End If
                 ' The 3-second pause runs only after a handled poll. After an exception the next
                 ' poll starts immediately.
@@ -195,7 +202,7 @@ Public Class frmPrincipal
 
         If Not Directory.Exists(caminhoBase) Then Directory.CreateDirectory(caminhoBase)
         While True
-            txtAndamento.Text = "Efetuando consulta de notas..."
+            MostrarAndamento("Efetuando consulta de notas...")
             ' File names carry day of month and time to the second, plus the NSU, e.g.
             ' "15143005-env-000000000001234.xml".
             arqEnvio = Path.Combine(caminhoBase, Now.ToString("ddHHmmss") & "-env-" & ultimoNsu & ".xml")
@@ -210,7 +217,7 @@ Public Class frmPrincipal
                 .versao = Interfoc.NFe.DistirbuicaoDFe.TVerDistDFe.Item100
                 .TipoConsulta = New Interfoc.NFe.DistirbuicaoDFe.distDFeIntDistNSU
                 .TipoConsulta.ultNSU = ultimoNsu
-                txtAndamento.Text &= vbCrLf & "UF: " & _codUF & " CNPJ: " & cpfCnpj & " NSU: " & ultimoNsu
+                MostrarAndamento(vbCrLf & "UF: " & _codUF & " CNPJ: " & cpfCnpj & " NSU: " & ultimoNsu, True)
             End With
             ' A new service instance signs with the selected certificate on each page.
             Dim consultaNotasService As New Interfoc.NFe.Servicos.ConsultaNotas(Interfoc.NFe.Core.TipoAmbiente.Producao, "", "", _certificado)
@@ -224,12 +231,12 @@ Public Class frmPrincipal
                 ' The next page starts from the ultNSU in this response. A response without ultNSU
                 ' throws, and the request is reported as failed.
                 ultimoNsu = docXml.GetElementsByTagName("ultNSU")(0).InnerText
-                txtAndamento.Text &= "Consulta enviada à Sefaz..."
+                MostrarAndamento("Consulta enviada à Sefaz...", True)
                 ' The full response XML goes to the remote service, which decides whether paging
                 ' continues.
                 retornoWs = _servicoRemoto.ProcessarConsultaNFeDistribuicaoDFe(solicitacao.idSolicitacao, cpfCnpj, docXml.OuterXml, _token)
                 _log.GravarLogEvento(retornoWs.descricao & vbCrLf & retornoWs.informacoes)
-                txtAndamento.Text &= "Resultado da consulta em processamento no sistema remoto..." & retornoWs.informacoes.Replace("<br/>", vbCr)
+                MostrarAndamento("Resultado da consulta em processamento no sistema remoto..." & retornoWs.informacoes.Replace("<br/>", vbCr), True)
                 ' Only 0 ends the paging. Any other value sends the next query at once, with no
                 ' pause, from the NSU just read.
                 If retornoWs.continuar = 0 Then
@@ -287,7 +294,7 @@ Public Class frmPrincipal
                 Else
                     ' Only the length is checked; the key's characters are sent as they are.
                     If chaves(posChave).Length = 44 Then
-                        txtAndamento.Text = "Efetuando manifestação da nota " & chaves(posChave)
+                        MostrarAndamento("Efetuando manifestação da nota " & chaves(posChave))
                         retornoManifestar = ManifestarNFe(chaves(posChave), manifestar, solicitacao.descricao)
 
                         '::: verificando se o xml já existe no sistema :::
@@ -312,7 +319,7 @@ Public Class frmPrincipal
                         houveFalha = True
                     End If
                 End If
-                txtAndamento.Text &= vbCrLf & retornoManifestar
+                MostrarAndamento(vbCrLf & retornoManifestar, True)
                 ' Keys before the last report Andamento. The last key reports Concluido or Falha
                 ' from its own houveFalha only, because the flag is reset for every key.
                 _servicoRemoto.Atualizar(solicitacao.idSolicitacao, cpfCnpj, retornoManifestar, CInt(If(posChave = chaves.Count - 1, If(Not houveFalha, WsServicoRemoto.StatusServicoRemoto.Concluido, WsServicoRemoto.StatusServicoRemoto.Falha), WsServicoRemoto.StatusServicoRemoto.Andamento)), _token)

@@ -33,9 +33,13 @@ Public MustInherit Class ServidorHttp
                 resposta = ex.ToString
             End Try
             Dim corpo As Byte() = Text.Encoding.UTF8.GetBytes(resposta)
-            contexto.Response.ContentType = tipo
-            contexto.Response.OutputStream.Write(corpo, 0, corpo.Length)
-            contexto.Response.Close()
+            Try
+                contexto.Response.ContentType = tipo
+                contexto.Response.OutputStream.Write(corpo, 0, corpo.Length)
+                contexto.Response.Close()
+            Catch ex As Exception
+                ' O cliente se foi no meio do pedido (um serviço parado por Abort), ou a substituta parou.
+            End Try
         End While
     End Sub
 

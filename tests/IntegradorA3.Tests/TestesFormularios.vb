@@ -139,6 +139,35 @@ Public Class TestesFormularios
     End Sub
 
     <Test>
+    Public Sub LogSegueGravandoDepoisDeParadasNoMeioDaGravacao()
+        Globals.cpfCnpj = Ambiente.CNPJ
+        Dim log As New Log
+        ' Como o serviço de monitoramento, que o Abort da parada pode pegar no meio de uma gravação.
+        For parada As Integer = 1 To 100
+            Dim gravador As New Threading.Thread(
+                Sub()
+                    Try
+                        While True
+                            log.GravarLogEvento("gravação interrompida")
+                            log.GravarLogErro("gravação interrompida", New Exception)
+                        End While
+                    Catch ex As IOException
+                        ' Uma gravação falhou: a verificação abaixo o mostra, sem derrubar o processo de testes.
+                    End Try
+                End Sub)
+            ' Sem o contexto do NUnit: um Abort na troca de contexto da partida derruba o Mono (FailFast).
+            Using Threading.ExecutionContext.SuppressFlow
+                gravador.Start()
+            End Using
+            Threading.Thread.Sleep(parada Mod 5)
+            gravador.Abort()
+            gravador.Join()
+        Next
+        Assert.DoesNotThrow(Sub() log.GravarLogEvento("depois das paradas"))
+        Assert.DoesNotThrow(Sub() log.GravarLogErro("depois das paradas", New Exception))
+    End Sub
+
+    <Test>
     Public Sub VerificacaoUsaOProxyDoConfig()
         Const URL_SERVICO As String = "IntegradorA3_WsServicoRemoto_ServicoRemoto"
         Dim original As String = Global.IntegradorA3.My.MySettings.Default(URL_SERVICO)

@@ -109,10 +109,15 @@ Public Class TestesPedidos
 
     <Test>
     Public Sub ServicoIniciadoAtendePedidoDaFila()
+        ' O andamento só muda pelo thread da janela: o driver X11 do Mono cai quando outro thread o muda.
+        Dim janela As Threading.Thread = Threading.Thread.CurrentThread, foraDaJanela As Boolean
+        AddHandler Ambiente.Principal.txtAndamento.TextChanged, Sub() If Threading.Thread.CurrentThread IsNot janela Then foraDaJanela = True
+        Dim manifestacao As Global.ServicoRemoto.Solicitacao = Ambiente.Remoto.Incluir(Ambiente.CNPJ, "ManifestacaoDestinatario", CHAVE1, "210210", "")
         Dim solicitacao As Global.ServicoRemoto.Solicitacao = Ambiente.Remoto.Incluir(Ambiente.CNPJ, "NFeConsultaDistribuicaoDFe", "0", "0", "")
         Ambiente.Principal.tsbIniciarPararServico.PerformClick()
-        Dialogos.Aguardar(Function() solicitacao.status = "Concluido")
+        Dialogos.Aguardar(Function() manifestacao.status = "Concluido" AndAlso solicitacao.status = "Concluido")
         Ambiente.Principal.tsbIniciarPararServico.PerformClick()
         Assert.That(File.Exists(Ambiente.Remoto.Arquivo(CHAVE2, "resNFe")))
+        Assert.That(foraDaJanela, [Is].False, "txtAndamento mudou fora do thread da janela")
     End Sub
 End Class
