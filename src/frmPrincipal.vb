@@ -366,7 +366,7 @@ Public Class frmPrincipal
                 ' = 54 characters, and the trailing "01" matches nSeqEvento = 1.
                 .infEvento.Id = "ID" & CInt(manifestacao) & .infEvento.chNFe & "01"
                 .infEvento.cOrgao = Interfoc.NFe.ManifestacaoDestinatario.TCOrgaoIBGE.Item91
-                .infEvento.tpAmb = Interfoc.NFe.ManifestacaoDestinatario.TAmb.Item2
+                .infEvento.tpAmb = Interfoc.NFe.ManifestacaoDestinatario.TAmb.Item1
                 .infEvento.Item = Globals.cpfCnpj
                 ' "zzz" appends the local UTC offset as ±hh:mm.
                 .infEvento.dhEvento = Now.ToString("yyyy-MM-ddTHH:mm:sszzz")
@@ -439,7 +439,7 @@ Public Class frmPrincipal
             Dim u() As String = {chave}
             donwloadXml.chNFe = u
             donwloadXml.CNPJ = cpfCnpj
-            donwloadXml.tpAmb = Interfoc.NFe.DownloadNotaEletronica.TAmb.Item2
+            donwloadXml.tpAmb = Interfoc.NFe.DownloadNotaEletronica.TAmb.Item1
             donwloadXml.versao = Interfoc.NFe.DownloadNotaEletronica.TVerDownloadNFe.Item100
             donwloadXml.xServ = Interfoc.NFe.DownloadNotaEletronica.TDownloadNFeXServ.DOWNLOADNFE
             If Not Directory.Exists(Path.Combine(Application.StartupPath, Globals.cpfCnpj, "NF-e")) Then

@@ -16,11 +16,10 @@ Public Class CancelamentoNFe
         End Set
     End Property
 
-    Private _DestinatarioNFe As Long
+    Private _DestinatarioNFe As String
 
     ''' <summary>
-    ''' Text is converted to Long when set. Non-numeric input throws, and leading zeros are not kept
-    ''' on read.
+    ''' The tax id is kept as text, so leading zeros stay.
     ''' </summary>
     Public Property DestinatarioNFe As String
         Get

@@ -16,10 +16,9 @@ Public Class CartaDeCorrecaoNFe
         End Set
     End Property
 
-    Private _DestinatarioNFe As Long
+    Private _DestinatarioNFe As String
     ''' <summary>
-    ''' A String property over a Long field. Non-numeric text throws on assignment, and
-    ''' "01234567000189" reads back as "1234567000189".
+    ''' The tax id is kept as text, so "01234567000189" reads back as it was set.
     ''' </summary>
     Public Property DestinatarioNFe As String
         Get

@@ -11,6 +11,11 @@ Public Class SubstitutaSefaz
     Private _ultimoProtocolo As Long = 891260000000000
 
     ''' <summary>
+    ''' Esta substituta é o ambiente de produção (tpAmb 1): evento ou download de outro ambiente é rejeitado (252).
+    ''' </summary>
+    Private Const AmbienteDiverge As String = "Rejeição: Ambiente informado diverge do Ambiente de recebimento"
+
+    ''' <summary>
     ''' O infEvento de cada evento registrado (135), na ordem em que chegou.
     ''' </summary>
     Public ReadOnly Property Eventos As New List(Of XElement)
@@ -142,7 +147,9 @@ Public Class SubstitutaSefaz
     Private Function Registrar(ByVal evento As XElement) As XElement
         Dim chave As String = evento.<chNFe>.Value
         Dim cStat As String, xMotivo As String, protocolo As XElement = Nothing
-        If Nota(chave) Is Nothing Then
+        If evento.<tpAmb>.Value <> "1" Then
+            cStat = "252" : xMotivo = AmbienteDiverge
+        ElseIf Nota(chave) Is Nothing Then
             cStat = "217" : xMotivo = "Rejeição: NF-e não consta na base de dados da SEFAZ"
         ElseIf Eventos.Any(Function(e) e.<chNFe>.Value = chave AndAlso e.<tpEvento>.Value = evento.<tpEvento>.Value AndAlso e.<nSeqEvento>.Value = evento.<nSeqEvento>.Value) Then
             cStat = "573" : xMotivo = "Rejeição: Duplicidade de evento"
@@ -173,13 +180,14 @@ Public Class SubstitutaSefaz
     ''' </summary>
     Private Function Baixar(ByVal pedido As XElement) As XElement
         Dim solicitante As String = pedido.<CNPJ>.Value
+        Dim producao As Boolean = pedido.<tpAmb>.Value = "1"
         Return <retDownloadNFe versao="1.00">
                    <tpAmb>1</tpAmb>
                    <verAplic>SUBSTITUTA</verAplic>
-                   <cStat>139</cStat>
-                   <xMotivo>Pedido de Download processado</xMotivo>
+                   <cStat><%= If(producao, "139", "252") %></cStat>
+                   <xMotivo><%= If(producao, "Pedido de Download processado", AmbienteDiverge) %></xMotivo>
                    <dhResp><%= Agora() %></dhResp>
-                   <%= pedido.<chNFe>.Select(Function(c) RetornoNota(c.Value, solicitante)) %>
+                   <%= If(producao, pedido.<chNFe>.Select(Function(c) RetornoNota(c.Value, solicitante)), Nothing) %>
                </retDownloadNFe>
     End Function
 
