@@ -195,10 +195,10 @@ Public Class frmPrincipal
         Dim caminhoBase As String = Path.Combine(Directory.GetCurrentDirectory, Globals.cpfCnpj, "NDeDistribuicaoDFe")
         Dim arqEnvio As String
         Dim arqRetorno As String
-        Dim retornoWs As New WsServicoRemoto.RetornoWs
+        Dim retornoWs As WsServicoRemoto.RetornoWs
         ' NSUs are sent as 15 characters. For example "1234" becomes "000000000001234", while
         ' longer values are left as they are.
-        Dim ultimoNsu As String = solicitacao.dados.ToString.PadLeft(15, "0")
+        Dim ultimoNsu As String = solicitacao.dados.PadLeft(15, "0")
 
         If Not Directory.Exists(caminhoBase) Then Directory.CreateDirectory(caminhoBase)
         While True
@@ -275,16 +275,12 @@ Public Class frmPrincipal
                 Select Case solicitacao.manifestacao
                     Case WsServicoRemoto.ManifestacaoDestinatarioNFe.Item210200
                         manifestar = 210200
-                        Exit Select
                     Case WsServicoRemoto.ManifestacaoDestinatarioNFe.Item210210
                         manifestar = 210210
-                        Exit Select
                     Case WsServicoRemoto.ManifestacaoDestinatarioNFe.Item210220
                         manifestar = 210220
-                        Exit Select
                     Case WsServicoRemoto.ManifestacaoDestinatarioNFe.Item210240
                         manifestar = 210240
-                        Exit Select
                 End Select
                 ' This only fails when the code matched no case above.
                 If CInt(manifestar) <> 210200 AndAlso CInt(manifestar) <> 210210 AndAlso CInt(manifestar) <> 210220 AndAlso CInt(manifestar) <> 210240 Then
@@ -322,7 +318,7 @@ Public Class frmPrincipal
                 MostrarAndamento(vbCrLf & retornoManifestar, True)
                 ' Keys before the last report Andamento. The last key reports Concluido or Falha
                 ' from its own houveFalha only, because the flag is reset for every key.
-                _servicoRemoto.Atualizar(solicitacao.idSolicitacao, cpfCnpj, retornoManifestar, CInt(If(posChave = chaves.Count - 1, If(Not houveFalha, WsServicoRemoto.StatusServicoRemoto.Concluido, WsServicoRemoto.StatusServicoRemoto.Falha), WsServicoRemoto.StatusServicoRemoto.Andamento)), _token)
+                _servicoRemoto.Atualizar(solicitacao.idSolicitacao, cpfCnpj, retornoManifestar, If(posChave = chaves.Count - 1, If(Not houveFalha, WsServicoRemoto.StatusServicoRemoto.Concluido, WsServicoRemoto.StatusServicoRemoto.Falha), WsServicoRemoto.StatusServicoRemoto.Andamento), _token)
             Next
         Catch ex As Exception
             _log.GravarLogErro("fmrPrincipal.RealizarManifestacao", ex)
@@ -433,15 +429,14 @@ Public Class frmPrincipal
         Dim arqEnvio As String = arq & "\envio_donwload_nfe-" & Now.ToString("yyyy-MM-dd HH-mm-ss-fff") & ".xml"
         Dim arqRetorno As String = arq & "\retorno_download_nfe-" & Now.ToString("yyyy-MM-dd HH-mm-ss-fff") & ".xml"
         Dim doc As New XmlDocument
-        Dim donwloadXml As New Interfoc.NFe.DownloadNotaEletronica.TDownloadNFe
+        Dim downloadXml As New Interfoc.NFe.DownloadNotaEletronica.TDownloadNFe
         Try
-            donwloadXml.versao = "1.00"
-            Dim u() As String = {chave}
-            donwloadXml.chNFe = u
-            donwloadXml.CNPJ = cpfCnpj
-            donwloadXml.tpAmb = Interfoc.NFe.DownloadNotaEletronica.TAmb.Item1
-            donwloadXml.versao = Interfoc.NFe.DownloadNotaEletronica.TVerDownloadNFe.Item100
-            donwloadXml.xServ = Interfoc.NFe.DownloadNotaEletronica.TDownloadNFeXServ.DOWNLOADNFE
+            downloadXml.versao = "1.00"
+            downloadXml.chNFe = {chave}
+            downloadXml.CNPJ = cpfCnpj
+            downloadXml.tpAmb = Interfoc.NFe.DownloadNotaEletronica.TAmb.Item1
+            downloadXml.versao = Interfoc.NFe.DownloadNotaEletronica.TVerDownloadNFe.Item100
+            downloadXml.xServ = Interfoc.NFe.DownloadNotaEletronica.TDownloadNFeXServ.DOWNLOADNFE
             If Not Directory.Exists(Path.Combine(Application.StartupPath, Globals.cpfCnpj, "NF-e")) Then
                 Directory.CreateDirectory(Path.Combine(Application.StartupPath, Globals.cpfCnpj, "NF-e"))
             End If
@@ -449,20 +444,20 @@ Public Class frmPrincipal
             Try
                 servNota = New Interfoc.NFe.Servicos.DownloadNota(Interfoc.NFe.Core.TipoAmbiente.Producao, "", "", _certificado)
                 If proxy IsNot Nothing Then servNota.SetProxy(proxy)
-                servNota.GerarXmlDownload(1, donwloadXml, arqEnvio)
+                servNota.GerarXmlDownload(1, downloadXml, arqEnvio)
             Catch ex As Exception
                 _log.GravarLogErro("EfetuarDownloadNota", ex)
                 _log.GravarLogEvento("Falha ao gerar o pedido de download da NF-e" & chave)
                 Return "Falha ao gerar o pedido de download da NF-e" & chave
             End Try
-            Dim retornoDonwload As Interfoc.NFe.DownloadNotaEletronica.TRetDownloadNFe = servNota.DownloadNotas(Interfoc.NFe.Core.SiglaUf.AN, Interfoc.NFe.Core.TipoAmbienteDonwload.Producao, arqEnvio, arqRetorno)
-            If retornoDonwload.cStat = "139" Then
+            Dim retornoDownload As Interfoc.NFe.DownloadNotaEletronica.TRetDownloadNFe = servNota.DownloadNotas(Interfoc.NFe.Core.SiglaUf.AN, Interfoc.NFe.Core.TipoAmbienteDonwload.Producao, arqEnvio, arqRetorno)
+            If retornoDownload.cStat = "139" Then
                 ' Only one key is sent, so only the first retNFe entry is examined. Batch status
                 ' 139 must come first, then the note's own status 140.
-                If retornoDonwload.retNFe(0).cStat = "140" Then
+                If retornoDownload.retNFe(0).cStat = "140" Then
                     ' The item is cast to the procNFe type. Any other item type throws here, and
                     ' the generic download failure message is returned.
-                    doc.LoadXml(CType(retornoDonwload.retNFe(0).Item, Interfoc.NFe.DownloadNotaEletronica.TRetDownloadNFeRetNFeProcNFe).Any.OuterXml)
+                    doc.LoadXml(CType(retornoDownload.retNFe(0).Item, Interfoc.NFe.DownloadNotaEletronica.TRetDownloadNFeRetNFeProcNFe).Any.OuterXml)
                     ' A storage result greater than 3 is reported as not saved, and any other
                     ' value as saved.
                     If _armazenamento.ReceberXml2(doc, "CHAVE_ARMAZENAMENTO", False) > 3 Then
@@ -473,12 +468,12 @@ Public Class frmPrincipal
                         Return "Donwload da NF-e " & chave & " efetuado (documento salvo no sistema)"
                     End If
                 Else
-                    _log.GravarLogEvento("Donwload da NF-e " & chave & " não disponibilizado (" & retornoDonwload.retNFe(0).cStat & " - " & retornoDonwload.retNFe(0).xMotivo & ")")
-                    Return "Donwload da NF-e " & chave & " não disponibilizado (" & retornoDonwload.retNFe(0).cStat & " - " & retornoDonwload.retNFe(0).xMotivo & ")"
+                    _log.GravarLogEvento("Donwload da NF-e " & chave & " não disponibilizado (" & retornoDownload.retNFe(0).cStat & " - " & retornoDownload.retNFe(0).xMotivo & ")")
+                    Return "Donwload da NF-e " & chave & " não disponibilizado (" & retornoDownload.retNFe(0).cStat & " - " & retornoDownload.retNFe(0).xMotivo & ")"
                 End If
             Else
-                _log.GravarLogEvento("Donwload da NF-e " & chave & " não disponibilizado (" & retornoDonwload.cStat & " - " & retornoDonwload.xMotivo & ")")
-                Return "Donwload da NF-e " & chave & " não disponibilizado (" & retornoDonwload.cStat & " - " & retornoDonwload.xMotivo & ")"
+                _log.GravarLogEvento("Donwload da NF-e " & chave & " não disponibilizado (" & retornoDownload.cStat & " - " & retornoDownload.xMotivo & ")")
+                Return "Donwload da NF-e " & chave & " não disponibilizado (" & retornoDownload.cStat & " - " & retornoDownload.xMotivo & ")"
             End If
         Catch ex As Exception
             _log.GravarLogEvento("Falha ao tentar efetuar o donwload da NF-e " & chave)
@@ -491,7 +486,7 @@ Public Class frmPrincipal
         Try
             Dim certificadoStore As New System.Security.Cryptography.X509Certificates.X509Store(System.Security.Cryptography.X509Certificates.StoreName.My, System.Security.Cryptography.X509Certificates.StoreLocation.CurrentUser)
             certificadoStore.Open(System.Security.Cryptography.X509Certificates.OpenFlags.ReadOnly)
-            Dim cert As New System.Security.Cryptography.X509Certificates.X509Certificate2Collection
+            Dim cert As System.Security.Cryptography.X509Certificates.X509Certificate2Collection
             ' Single selection from the user's personal store. An empty result means the dialog
             ' was cancelled or the store has no certificates.
             cert = System.Security.Cryptography.X509Certificates.X509Certificate2UI.SelectFromCollection(certificadoStore.Certificates, "Certificado(s) Digital(is) disponível(is)", "Selecione o certificado digital para uso no aplicativo:", System.Security.Cryptography.X509Certificates.X509SelectionFlag.SingleSelection)
